@@ -54,6 +54,33 @@ Partial Public Class main
 
     End Sub 'New
 
+    ''' <summary>
+    ''' Loads the settings kept under RegSTR. Each is read as New reads Style and Type; a missing
+    ''' key or value gives the default here, which lists sizes in KB with two decimals.
+    ''' </summary>
+    Public Sub RegKey_Load()
+        On Error Resume Next
+        CF_Sort = CBool(Setting("Sort", False))
+        ' The size unit: 0 bytes, 1 KB, 2 MB, 3 GB.
+        CP_INT = CInt(Setting("SizeUnit", 1))
+        CP_Val = 1024 ^ CP_INT
+        CP_STR = {" Bytes", " KB", " MB", " GB"}(CP_INT)
+        DP_Int = CInt(Setting("DecimalPlaces", 2))
+        DP_STR = StrDup(DP_Int, "0")
+        DP_Sym = "."c
+        ' Without the digit separator the size format is "##0.00" instead of "#,0.00".
+        DS_STR = CStr(Setting("DigitSeparator", "True"))
+        DS_Boo = CBool(DS_STR)
+        DS_Sym = If(DS_Boo, ","c, "#"c)
+        LP_STR = CStr(Setting("Collapsed", "False"))
+        LP_Boo = CBool(LP_STR)
+        FT_STR = Setting("FileTypes", New String() {".htm", ".html", ".shtml", ".xhtml", ".php", ".asp", ".aspx", ".jsp", ".cfm"})
+    End Sub
+
+    Private Function Setting(ByVal Name As String, ByVal DefaultValue As Object) As Object
+        Return If(Registry.GetValue(RegSTR, Name, Nothing), DefaultValue)
+    End Function
+
     Public Sub Enage_Main()
         On Error Resume Next
         AddHandler Me.KeyUp, AddressOf Control_KeyUp
@@ -172,7 +199,7 @@ Partial Public Class main
     ''' A synthetic single left click at (0, 0) with no wheel delta, for calling mouse handlers from
     ''' code.
     ''' </summary>
-    Dim EMUMouseclick As System.Windows.Forms.MouseEventArgs = New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)
+    Friend EMUMouseclick As System.Windows.Forms.MouseEventArgs = New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0)
     '/////////////////////////////////////////////////////////
     '////////////////////////  Website  //////////////////////
     '/////////////////////////////////////////////////////////
@@ -192,34 +219,34 @@ Partial Public Class main
     '/////////////////////////////////////////////////////////
     '//////////////////////  CrawlSpace  /////////////////////
     '/////////////////////////////////////////////////////////
-    Dim CrawledFilesLV As New System.Windows.Forms.ListView
+    Friend CrawledFilesLV As New System.Windows.Forms.ListView
     Dim CF_Included As New System.Windows.Forms.ColumnHeader
     Dim CF_FileName As New System.Windows.Forms.ColumnHeader
     Dim CF_FileType As New System.Windows.Forms.ColumnHeader
     Dim CF_FileSize As New System.Windows.Forms.ColumnHeader
     Dim CF_ModificationDate As New System.Windows.Forms.ColumnHeader
-    Dim SightToolTip As New System.Windows.Forms.ToolTip
-    Dim CrawlSpace As New System.Windows.Forms.Panel
-    Dim URL_Label As New Web_Label
-    Dim Bro_Label As New Web_Label
-    Dim URL_Text As New System.Windows.Forms.TextBox
+    Friend SightToolTip As New System.Windows.Forms.ToolTip
+    Friend CrawlSpace As New System.Windows.Forms.Panel
+    Friend URL_Label As New Web_Label
+    Friend Bro_Label As New Web_Label
+    Friend URL_Text As New System.Windows.Forms.TextBox
     Dim ScanBTN As New System.Windows.Forms.Label
-    Dim CS_ExpandBTN As New System.Windows.Forms.Label
+    Friend CS_ExpandBTN As New System.Windows.Forms.Label
     Dim CS_PaneBTN As New System.Windows.Forms.Label
-    Dim StyleLB As New System.Windows.Forms.Label
-    Dim TypeLB As New System.Windows.Forms.Label
-    Dim Style_Text As New Web_Label
-    Dim Style_XML As New Web_Label
-    Dim Type_Online As New Web_Label
-    Dim Type_Offline As New Web_Label
-    Dim Type_Robot As New Web_Label
-    Dim FTP_LoginLB As New Web_Label
+    Friend StyleLB As New System.Windows.Forms.Label
+    Friend TypeLB As New System.Windows.Forms.Label
+    Friend Style_Text As New Web_Label
+    Friend Style_XML As New Web_Label
+    Friend Type_Online As New Web_Label
+    Friend Type_Offline As New Web_Label
+    Friend Type_Robot As New Web_Label
+    Friend FTP_LoginLB As New Web_Label
     Dim Bro_Dialog As New System.Windows.Forms.FolderBrowserDialog
     ''' <summary>
     ''' Like WebsiteURL, this starts as prompt text rather than an address.
     ''' </summary>
-    Dim OfflineWebAddress As String = "Enter URL"
-    Dim OfflineWebAddressTXT As New System.Windows.Forms.TextBox
+    Friend OfflineWebAddress As String = "Enter URL"
+    Friend OfflineWebAddressTXT As New System.Windows.Forms.TextBox
     Dim ActivityIndi As New Web_Label
 
     Dim CF_STR As String
@@ -255,7 +282,7 @@ Partial Public Class main
     '/////////////////////////////////////////////////////////
     '/////////////////////  File Options  ////////////////////
     '/////////////////////////////////////////////////////////
-    Dim FileOptionsPanel As New System.Windows.Forms.Panel
+    Friend FileOptionsPanel As New System.Windows.Forms.Panel
     Dim FileOptionsHeader As New System.Windows.Forms.Label
     Dim FOCloseBTN As New System.Windows.Forms.Label
     Dim FO_LastModHead As New System.Windows.Forms.Label
@@ -310,11 +337,6 @@ Partial Public Class main
     '/////////////////////////////////////////////////////////
     '//////////////// Online Threads & Delegates /////////////
     '/////////////////////////////////////////////////////////
-    Delegate Sub File_ListD(ByVal FileList As Array, ByVal MiscList As Array)
-    ''' <summary>
-    ''' The signature must match SubmitSite_Task, which Submit_Sitemap_Delegate is bound to.
-    ''' </summary>
-    Delegate Sub Submit_SitemapD(ByVal Crawl_Files As Array, ByVal ROB_val As Array)
     '/////////////////////////////////////////////////////////
     '///////////////////// Main Thread ///////////////////////
     '/////////////////////////////////////////////////////////

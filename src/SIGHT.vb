@@ -16,6 +16,7 @@ Public Module SIGHT
         Private Declare Function SetCursor Lib "user32.dll" Alias "SetCursor" (ByVal nCursorNum As Integer) As Integer
 
         Protected Overrides Sub WndProc(ByRef m As Message)
+            On Error Resume Next
             ' WM_SETCURSOR is handled here and not passed to the base, so the default arrow never
             ' replaces the hand cursor.
             If m.Msg = WM_SETCURSOR Then
@@ -36,6 +37,7 @@ Public Module SIGHT
         Private Declare Function SetCursor Lib "user32.dll" Alias "SetCursor" (ByVal nCursorNum As Integer) As Integer
 
         Protected Overrides Sub WndProc(ByRef m As Message)
+            On Error Resume Next
             ' Same cursor override as Web_Image, so the label behaves like a link.
             If m.Msg = WM_SETCURSOR Then
                 SetCursor(LoadCursor(0, IDC_HAND))

@@ -45,6 +45,22 @@ Partial Public Class main
 #Region "OBJECTS: INTERNET CONNECTIVITY"
 
     'SIGHT VISIT-WEBPAGE: Opens the specified webpage in the user's default Internet Browser
+    Protected Friend Sub Control_VisitWebpage_Task(ByVal sender As Object, ByVal e As EventArgs)
+        On Error Resume Next
+        If sender Is Facebook_MI Then
+            Process.Start(ES_FacebookSTR)
+        ElseIf sender Is Twitter_MI Then
+            Process.Start(ES_TwitterSTR)
+        ElseIf sender Is Pelronor_MI Then
+            Process.Start(ES_PelronorSTR)
+        ElseIf sender Is Product_MI Then
+            Process.Start(ES_ProductSTR)
+        Else
+            ' Launcher, Help Centre and Configuration Utility are parts of the Pelronor launcher,
+            ' which is told the part by the menu item's name.
+            Process.Start(InstallSTR & "Launcher\Launcher.exe", sender.Name)
+        End If
+    End Sub
 
 #End Region
 

@@ -266,6 +266,234 @@ Partial Public Class main
             FileOptionsPanel.Controls.Add(FO_AdPlaceholder)
         End With
     End Sub
+    ''' <summary>
+    ''' Builds the finalize menu along the bottom of the form, above the status strip. It starts
+    ''' hidden and disabled; FinalizeMenu shows it and moves the list up by its height.
+    ''' </summary>
+    Public Sub Engage_FinalizeMenu()
+        On Error Resume Next
+        Dim MainFont As New Font("Arial Black", 8.25, FontStyle.Bold, GraphicsUnit.Point)
+
+        With FinalizeMenuPanel
+            .Anchor = AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
+            .BackColor = Color.WhiteSmoke
+            .Enabled = False
+            .Font = SightFont
+            .Location = New Point(0, 383)
+            .Name = "FinalizeMenuPanel"
+            .Size = New Size(809, 90)
+            .Visible = False
+            Me.Controls.Add(FinalizeMenuPanel)
+        End With
+        With FCloseBTN
+            .Anchor = AnchorStyles.Top Or AnchorStyles.Right
+            .BackColor = Color.Transparent
+            .BackgroundImage = Global.Sight.My.Resources.Resources.CloseBTN_Normal
+            .Location = New Point(787, 6)
+            .Name = "FCloseBTN"
+            .Size = New Size(14, 14)
+            AddHandler .MouseDown, AddressOf Control_MouseDown
+            AddHandler .MouseLeave, AddressOf Control_MouseLeave
+            AddHandler .MouseHover, AddressOf Control_MouseHover
+            AddHandler .MouseClick, AddressOf Control_MouseClick
+            SightToolTip.SetToolTip(FCloseBTN, "Close Finalize Menu")
+            FinalizeMenuPanel.Controls.Add(FCloseBTN)
+        End With
+        With F_SitemapLocation
+            .BackColor = Color.Transparent
+            .Font = MainFont
+            .ForeColor = Color.DimGray
+            .Location = New Point(12, 8)
+            .Name = "F_SitemapLocation"
+            .Size = New Size(200, 15)
+            .Text = "SITEMAP SAVE LOCATION:"
+            FinalizeMenuPanel.Controls.Add(F_SitemapLocation)
+        End With
+        ' The label shows the save location; a click swaps it for the text box and browse button.
+        With F_SitemapLocationLB
+            .BackColor = Color.Transparent
+            .ForeColor = Color.DimGray
+            .Location = New Point(12, 29)
+            .Name = "F_SitemapLocationLB"
+            .Size = New Size(400, 16)
+            .Text = WebsiteSav
+            AddHandler .MouseDown, AddressOf Control_MouseDown
+            AddHandler .MouseLeave, AddressOf Control_MouseLeave
+            AddHandler .MouseHover, AddressOf Control_MouseHover
+            AddHandler .MouseClick, AddressOf Control_MouseClick
+            SightToolTip.SetToolTip(F_SitemapLocationLB, "Change Sitemap Save Location")
+            FinalizeMenuPanel.Controls.Add(F_SitemapLocationLB)
+        End With
+        With F_SitemapSaveLocationTXT
+            .Enabled = False
+            .ForeColor = Color.DimGray
+            .Location = New Point(12, 27)
+            .Name = "F_SitemapSaveLocationTXT"
+            .Size = New Size(370, 20)
+            .Visible = False
+            AddHandler .KeyUp, AddressOf Control_KeyUp
+            FinalizeMenuPanel.Controls.Add(F_SitemapSaveLocationTXT)
+        End With
+        With F_SitemapLocationBroLB
+            .BackColor = Color.Transparent
+            .BackgroundImage = Global.Sight.My.Resources.Resources.BrowseBTN_Normal
+            .Enabled = False
+            .Location = New Point(388, 28)
+            .Name = "F_SitemapLocationBroLB"
+            .Size = New Size(24, 19)
+            .Visible = False
+            AddHandler .MouseDown, AddressOf Control_MouseDown
+            AddHandler .MouseLeave, AddressOf Control_MouseLeave
+            AddHandler .MouseHover, AddressOf Control_MouseHover
+            AddHandler .MouseClick, AddressOf Control_MouseClick
+            SightToolTip.SetToolTip(F_SitemapLocationBroLB, "Browse Sitemap Save Location")
+            FinalizeMenuPanel.Controls.Add(F_SitemapLocationBroLB)
+        End With
+        With F_CompressCB
+            .AutoSize = True
+            .ForeColor = Color.DimGray
+            .Location = New Point(12, 58)
+            .Name = "F_CompressCB"
+            .Text = "Compress Sitemap (GZip)"
+            FinalizeMenuPanel.Controls.Add(F_CompressCB)
+        End With
+        ' Submitting needs the upload, so Control_ValueChanged enables F_SubmitCB with it.
+        With F_UploadCB
+            .AutoSize = True
+            .ForeColor = Color.DimGray
+            .Location = New Point(190, 58)
+            .Name = "F_UploadCB"
+            .Text = "Upload Sitemap"
+            AddHandler .CheckedChanged, AddressOf Control_ValueChanged
+            FinalizeMenuPanel.Controls.Add(F_UploadCB)
+        End With
+        With F_SubmitCB
+            .Enabled = False
+            .Location = New Point(320, 58)
+            .Name = "F_SubmitCB"
+            .Size = New Size(15, 17)
+            FinalizeMenuPanel.Controls.Add(F_SubmitCB)
+        End With
+        With F_SubmitSitemapeLB
+            .AutoSize = True
+            .BackColor = Color.Transparent
+            .ForeColor = Color.DimGray
+            .Location = New Point(336, 60)
+            .Name = "F_SubmitSitemapeLB"
+            .Text = "Submit Sitemap"
+            SightToolTip.SetToolTip(F_SubmitSitemapeLB, "Ping Bing and Google with the Uploaded Sitemap")
+            FinalizeMenuPanel.Controls.Add(F_SubmitSitemapeLB)
+        End With
+        With F_UploadSettingsLB
+            .Anchor = AnchorStyles.Top Or AnchorStyles.Right
+            .BackColor = Color.Transparent
+            .BackgroundImage = Global.Sight.My.Resources.Resources.UploadSettingsBTN_Normal
+            .Location = New Point(560, 40)
+            .Name = "F_UploadSettingsLB"
+            .Size = New Size(110, 25)
+            AddHandler .MouseDown, AddressOf Control_MouseDown
+            AddHandler .MouseLeave, AddressOf Control_MouseLeave
+            AddHandler .MouseHover, AddressOf Control_MouseHover
+            AddHandler .MouseClick, AddressOf Control_MouseClick
+            SightToolTip.SetToolTip(F_UploadSettingsLB, "Set FTP Credentials")
+            FinalizeMenuPanel.Controls.Add(F_UploadSettingsLB)
+        End With
+        With F_GenerateSitemapLB
+            .Anchor = AnchorStyles.Top Or AnchorStyles.Right
+            .BackColor = Color.Transparent
+            .BackgroundImage = Global.Sight.My.Resources.Resources.GenerateBTN_Normal
+            .Location = New Point(680, 40)
+            .Name = "F_GenerateSitemapLB"
+            .Size = New Size(110, 25)
+            AddHandler .MouseDown, AddressOf Control_MouseDown
+            AddHandler .MouseLeave, AddressOf Control_MouseLeave
+            AddHandler .MouseHover, AddressOf Control_MouseHover
+            AddHandler .MouseClick, AddressOf Control_MouseClick
+            SightToolTip.SetToolTip(F_GenerateSitemapLB, "Generate Sitemap")
+            FinalizeMenuPanel.Controls.Add(F_GenerateSitemapLB)
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Builds the FTP login window. It and every control in it carry the Tag "UploadWND", the only
+    ''' controls the mouse handlers answer while it is open; Control_Enter and Control_Leave clear
+    ''' and restore the placeholders of its text boxes.
+    ''' </summary>
+    Public Sub Engage_UploadWND()
+        On Error Resume Next
+        With UploadWND
+            .BackColor = Color.WhiteSmoke
+            .BorderStyle = BorderStyle.FixedSingle
+            .Enabled = False
+            .Font = SightFont
+            .Location = New Point(274, 160)
+            .Name = "UploadWND"
+            .Size = New Size(260, 150)
+            .Tag = "UploadWND"
+            .Visible = False
+            Me.Controls.Add(UploadWND)
+            .BringToFront()
+        End With
+        With U_CloseBTN
+            .BackColor = Color.Transparent
+            .BackgroundImage = Global.Sight.My.Resources.Resources.CloseBTN_Normal
+            .Location = New Point(238, 6)
+            .Name = "U_CloseBTN"
+            .Size = New Size(14, 14)
+            .Tag = "UploadWND"
+            AddHandler .MouseDown, AddressOf Control_MouseDown
+            AddHandler .MouseLeave, AddressOf Control_MouseLeave
+            AddHandler .MouseHover, AddressOf Control_MouseHover
+            AddHandler .MouseClick, AddressOf Control_MouseClick
+            UploadWND.Controls.Add(U_CloseBTN)
+        End With
+        With U_UsernameTXT
+            .ForeColor = Color.DimGray
+            .Location = New Point(20, 28)
+            .Name = "U_UsernameTXT"
+            .Size = New Size(220, 20)
+            .Tag = "UploadWND"
+            .Text = "Enter Username"
+            AddHandler .Enter, AddressOf Control_Enter
+            AddHandler .Leave, AddressOf Control_Leave
+            UploadWND.Controls.Add(U_UsernameTXT)
+        End With
+        With U_PassTXT
+            .ForeColor = Color.DimGray
+            .Location = New Point(20, 56)
+            .Name = "U_PassTXT"
+            .Size = New Size(220, 20)
+            .Tag = "UploadWND"
+            .Text = "Enter Password"
+            AddHandler .Enter, AddressOf Control_Enter
+            AddHandler .Leave, AddressOf Control_Leave
+            UploadWND.Controls.Add(U_PassTXT)
+        End With
+        With U_URLTXT
+            .ForeColor = Color.DimGray
+            .Location = New Point(20, 84)
+            .Name = "U_URLTXT"
+            .Size = New Size(220, 20)
+            .Tag = "UploadWND"
+            .Text = "Enter Website Host"
+            AddHandler .Enter, AddressOf Control_Enter
+            AddHandler .Leave, AddressOf Control_Leave
+            UploadWND.Controls.Add(U_URLTXT)
+        End With
+        With U_ConfirmBTN
+            .BackColor = Color.Transparent
+            .BackgroundImage = Global.Sight.My.Resources.Resources.SaveBTN_Normal
+            .Location = New Point(167, 114)
+            .Name = "U_ConfirmBTN"
+            .Size = New Size(73, 21)
+            .Tag = "UploadWND"
+            AddHandler .MouseDown, AddressOf Control_MouseDown
+            AddHandler .MouseLeave, AddressOf Control_MouseLeave
+            AddHandler .MouseClick, AddressOf Control_MouseClick
+            SightToolTip.SetToolTip(U_ConfirmBTN, "Save FTP Settings")
+            UploadWND.Controls.Add(U_ConfirmBTN)
+        End With
+    End Sub
     Protected Friend Sub FileOptionPane_Paint()
         On Error Resume Next
         ' Nothing is drawn while the panel is hidden.

@@ -370,10 +370,10 @@ RobotFound:
             ElseIf sender Is F_GenerateSitemapLB Then  'generate sitemap click
                 sender.BackgroundImage = My.Resources.GenerateBTN_Normal
                 GenerateSitemap()
-            ElseIf sender Is STS_EvrnetBTN Then  'render options context menu
+            ElseIf sender Is STS_PelronorBTN Then  'render options context menu
                 ' The menu is placed relative to the bottom-right of the form, 24 px in from the
                 ' right edge and 42 px up from the bottom.
-                EvrnetBTN_Context.Show(Me, New Point(Me.ClientRectangle.Location.X + Me.Width - 24, Me.ClientRectangle.Location.Y + Me.Height - 42))
+                PelronorBTN_Context.Show(Me, New Point(Me.ClientRectangle.Location.X + Me.Width - 24, Me.ClientRectangle.Location.Y + Me.Height - 42))
             ElseIf sender Is U_CloseBTN Then  'close upload window
                 sender.Image = Nothing
                 With UploadWND
@@ -413,7 +413,7 @@ RobotFound:
                 FCloseBTN.Image = Nothing
             End If
         ElseIf e.Button = Windows.Forms.MouseButtons.Right Then  'right mouse button orders
-            If sender Is STS_EvrnetBTN Then  'evernote button
+            If sender Is STS_PelronorBTN Then  'evernote button
                 ' A right click is rerouted through this handler with EMUMouseclick. It opens the
                 ' same menu only if those args hold the left button.
                 Control_MouseClick(sender, EMUMouseclick)
@@ -449,6 +449,38 @@ RobotFound:
                 ' Width and height are reduced by 1 so the right and bottom edges fall inside the
                 ' control. The rectangle is drawn outside Paint, so the next repaint erases it.
                 g.DrawRectangle(Pens.DimGray, New Rectangle(New Point(0, 0), New Size(.Width - 1, .Height - 1)))
+            End With
+        End If
+    End Sub
+    Protected Friend Sub Control_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+        On Error Resume Next
+        If sender Is URL_Text Or sender Is URL_Label Then 'commit the website URL, or cancel the edit
+            If e.KeyCode = Keys.Enter Then
+                URL_Edit(False)
+            ElseIf e.KeyCode = Keys.Escape And sender Is URL_Text Then
+                URL_Edit(True)
+            End If
+        ElseIf sender Is OfflineWebAddressTXT And e.KeyCode = Keys.Enter Then 'offline base address
+            ' An address FormatWebAddress can't use is kept as Nothing, so GenerateSitemap asks again.
+            OfflineWebAddress = FormatWebAddress(OfflineWebAddressTXT.Text)
+            With OfflineWebAddressTXT
+                .Visible = False
+                .Enabled = False
+            End With
+        ElseIf sender Is F_SitemapSaveLocationTXT And e.KeyCode = Keys.Enter Then 'sitemap save location
+            WebsiteSav = F_SitemapSaveLocationTXT.Text
+            With F_SitemapSaveLocationTXT
+                .Visible = False
+                .Enabled = False
+            End With
+            With F_SitemapLocationBroLB
+                .Visible = False
+                .Enabled = False
+            End With
+            With F_SitemapLocationLB
+                .Text = WebsiteSav
+                .Enabled = True
+                .Visible = True
             End With
         End If
     End Sub

@@ -427,10 +427,10 @@ Partial Public Class main
                         End With
 
                         ' Equality is exact: a file is left out only when its attributes are
-                        ' exactly one of these four sets.
+                        ' exactly one of these five sets; Hidden alone is how Mono marks a dot file.
                         If IO.File.GetAttributes(SiteMempF) <> (IO.FileAttributes.Hidden Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteMempF) <> _
                             (IO.FileAttributes.ReadOnly Or IO.FileAttributes.Hidden Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteMempF) <> (IO.FileAttributes.Hidden _
-                                Or IO.FileAttributes.System Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteMempF) <> (IO.FileAttributes.Hidden Or IO.FileAttributes.System) Then
+                                Or IO.FileAttributes.System Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteMempF) <> (IO.FileAttributes.Hidden Or IO.FileAttributes.System) And IO.File.GetAttributes(SiteMempF) <> IO.FileAttributes.Hidden Then
                             CrawledFilesLV.Items.Add(LV_File)
                         End If
                     Next
