@@ -1,5 +1,4 @@
 Imports System.IO.Compression
-Imports System.Threading
 Imports System.Xml.Linq
 
 ''' <summary>The rules, branches and error paths the jobs rest on, through the program's own handlers.</summary>
