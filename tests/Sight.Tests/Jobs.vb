@@ -131,8 +131,7 @@ Public Class Jobs
                 Click(Form.Style_Text)
                 Click(Part("CS_PaneBTN"))
                 Assert.True(Form.FileOptionsPanel.Visible)
-                Row("/index").Selected = True
-                Row("/index").Focused = True
+                SelectRow("/index")
             End Sub)
         ' A text sitemap offers to switch to XML, where these options apply.
         Dim Shown As List(Of String) = Run(Sub() Click(Part("FO_LastModHead_Opt")))
@@ -189,17 +188,12 @@ Public Class Jobs
 
     <Fact>
     Public Sub J9_GenerateWritesTheSitemapAndRobots()
-        Dim Site As String = MakeSite(), Out As String = Directory.CreateDirectory(Path.Combine(Temp, "out-j9")).FullName
+        Dim Out As String = Directory.CreateDirectory(Path.Combine(Temp, "out-j9")).FullName
+        ReadyToGenerate(Out)
         Run(Sub()
-                CrawlOffline(Site)
                 Click(Form.Style_Text)
-                Click(Form.Type_Offline)
-                Form.OfflineWebAddressTXT.Text = "www.example.com"
-                PressEnter(Form.OfflineWebAddressTXT)
-                Row("/index").Selected = True
-                Row("/index").Focused = True
+                SelectRow("/index")
                 Click(Part("FO_RoboNoBTN"))
-                OpenFinalize(Out)
                 Click(Part("F_GenerateSitemapLB"))
             End Sub)
         Assert.Equal({"http://www.example.com/about.htm", "http://www.example.com/index.html"}, File.ReadAllLines(Path.Combine(Out, "sitemap.txt")).OrderBy(Function(Line) Line))
@@ -212,8 +206,7 @@ Public Class Jobs
             CrawlOnline(Server)
             Dim Shown As List(Of String) = Run(Sub()
                                                    Click(Form.Style_Text)
-                                                   Row("/index").Selected = True
-                                                   Row("/index").Focused = True
+                                                   SelectRow("/index")
                                                    Click(Part("FO_RoboNoBTN"))
                                                    OpenFinalize(Directory.CreateDirectory(Path.Combine(Temp, "out-j10")).FullName)
                                                    Part("F_UploadCB").Checked = True

@@ -104,8 +104,7 @@ Public Class Rules
                 CrawlOffline(Site)
                 Click(Form.Style_XML)
                 Click(Part("CS_PaneBTN"))
-                Row("/style").Selected = True
-                Row("/style").Focused = True
+                SelectRow("/style")
             End Sub)
         Dim Shown As List(Of String) = Run(Sub() Click(Part("FO_PriorityHead_Opt")), Answers:={DialogResult.Cancel})
         Assert.Equal({"Include file in sitemap?"}, Shown)
@@ -120,19 +119,6 @@ Public Class Rules
             End Sub)
     End Sub
 
-    ''' <summary>An offline site crawled, with the base address and the save location set.</summary>
-    Private Shared Function ReadyToGenerate(Out As String) As String
-        Dim Site As String = MakeSite()
-        Run(Sub()
-                CrawlOffline(Site)
-                Click(Form.Type_Offline)
-                Form.OfflineWebAddressTXT.Text = "www.example.com"
-                PressEnter(Form.OfflineWebAddressTXT)
-                OpenFinalize(Out)
-            End Sub)
-        Return Site
-    End Function
-
     <Fact>
     Public Sub TheXMLSitemapListsTheOptionsAfterLoc()
         Dim Out As String = Directory.CreateDirectory(Path.Combine(Temp, "out-xml")).FullName
@@ -140,8 +126,7 @@ Public Class Rules
         Run(Sub()
                 Click(Form.Style_XML)
                 Click(Part("CS_PaneBTN"))
-                Row("/index").Selected = True
-                Row("/index").Focused = True
+                SelectRow("/index")
                 Click(Part("FO_PriorityHead_Opt"))
                 Click(Part("FO_ChangeFreqHead_Opt"))
                 Click(Part("FO_LastModHead_Opt"))

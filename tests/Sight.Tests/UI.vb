@@ -130,6 +130,24 @@ Friend Module UI
         Return Form.CrawledFilesLV.Items.Cast(Of ListViewItem).Single(Function(Item) Item.SubItems(1).Text = Name)
     End Function
 
+    ''' <summary>Selects and focuses a row, as clicking it does.</summary>
+    Friend Sub SelectRow(Name As String)
+        Row(Name).Selected = True
+        Row(Name).Focused = True
+    End Sub
+
+    ''' <summary>An offline site crawled, with the base address and the save location set.</summary>
+    Friend Sub ReadyToGenerate(Out As String)
+        Dim Site As String = MakeSite()
+        Run(Sub()
+                CrawlOffline(Site)
+                Click(Form.Type_Offline)
+                Form.OfflineWebAddressTXT.Text = "www.example.com"
+                PressEnter(Form.OfflineWebAddressTXT)
+                OpenFinalize(Out)
+            End Sub)
+    End Sub
+
     ''' <summary>Opens the finalize menu and sets the save location as a user types it.</summary>
     Friend Sub OpenFinalize(Folder As String)
         If Not Form.FinalizeMenuPanel.Visible Then Click(Part("STS_FinalizeBTN"))
