@@ -109,7 +109,7 @@ Partial Public Class main
             .Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
             .Location = New System.Drawing.Point(54, 11)
             .MaximumSize = New System.Drawing.Size(295, 15)
-            .MinimumSize = New System.Drawing.Size(15, 16)
+            .MinimumSize = New System.Drawing.Size(0, 16)
             .Name = "URL_Label"
             ' TabStop False keeps the label out of keyboard tab order, so it is reachable only by
             ' mouse.

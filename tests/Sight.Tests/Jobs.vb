@@ -60,6 +60,7 @@ Public Class Jobs
                 EnterURL("http://www.Example.com")
                 Assert.Equal("ftp://www.example.com/", Form.WebsiteURL)
                 Assert.Equal("example.com", Form.URL_Label.Text)
+                Assert.True(Form.URL_Label.Width >= Form.URL_Label.PreferredWidth)
                 Click(Form.Type_Offline)
                 EnterURL(Site.TrimEnd("\"c))
                 Assert.Equal(Site, Form.WebsiteURL)
