@@ -8,14 +8,14 @@ Public Class Jobs
 
     ''' <summary>Sight.exe started as the README starts it; the names of the windows called "Sight" on the display.</summary>
     Friend Shared Function StartSight(Launcher As String, ByRef Window As String) As Process
-        Dim Before As String = Xdotool("search --name ^Sight$")
+        Dim Before As String = Xdotool("search --onlyvisible --name ^Sight$")
         Dim Start As New ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sight.exe")) With {.UseShellExecute = False}
         Start.EnvironmentVariables("MONO_REGISTRY_PATH") = RegistryFor(Launcher)
         StartSight = Process.Start(Start)
         Dim Deadline As Date = Date.Now.AddSeconds(60)
         Do Until StartSight.HasExited OrElse Date.Now > Deadline
             Thread.Sleep(250)
-            Window = Xdotool("search --name ^Sight$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Except(Before.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)).FirstOrDefault()
+            Window = Xdotool("search --onlyvisible --name ^Sight$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Except(Before.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)).FirstOrDefault()
             If Window IsNot Nothing Then Exit Do
         Loop
     End Function
