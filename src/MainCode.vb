@@ -66,12 +66,14 @@ Partial Public Class main
                     Overlay = ShadowColor
                     ' An alpha of 10 gives a faint grey wash over the control's whole client area.
                     Grafic.FillRectangle(Overlay, New RectangleF(New PointF(0, 0), .Size))
+                    Grafic.Dispose() : ShadowColor.Dispose()
                 End With
 
                 With DirectCast(sender, System.Windows.Forms.Control).CreateGraphics()
                     ' The width and height are reduced by 1 because DrawRectangle covers one extra
                     ' pixel on the right and bottom edges.
                     .DrawRectangle(Pens.DimGray, New Rectangle(New Point(0, 0), New Size(DirectCast(sender, System.Windows.Forms.Control).Width - 1, DirectCast(sender, System.Windows.Forms.Control).Height - 1)))
+                    .Dispose()
                 End With
             End If
         End If
@@ -209,8 +211,9 @@ Partial Public Class main
             If F_SubmitCB.Enabled = False Then F_SubmitCB.Checked = Nothing
         Else
             ' 50,000 URLs is the sitemap protocol's per-file limit. Above it the options are not
-            ' recorded, and the save routines also refuse to write.
-            If CrawledFilesLV.SelectedItems.Count <= 0 Or CrawledFilesLV.Items.Count > 50000 Then Exit Sub
+            ' recorded, and the save routines also refuse to write. A disabled control is only
+            ' being reset by the focus handler, so that change is not recorded either.
+            If CrawledFilesLV.SelectedItems.Count <= 0 Or CrawledFilesLV.Items.Count > 50000 Or sender.Enabled = False Then Exit Sub
 
             If sender Is FO_LastModDTP Then
                 Dim iFile As System.Windows.Forms.ListViewItem = CrawledFilesLV.FocusedItem, n As Integer = 0
@@ -295,7 +298,7 @@ SavePriority:
     Protected Friend Sub SaveXML(ByVal SitemapPath As String) 'Saves XML sitemaps to users system
         Dim x As Integer, y As String, z As String, UrlElement As System.Xml.Linq.XElement, CachedFiles As System.Xml.Linq.XDocument, xElement2 As System.Xml.Linq.XElement, xElement3 As System.Xml.Linq.XElement, xElement4 As System.Xml.Linq.XElement
         Dim xDoc As System.Xml.Linq.XDocument, xElement1 As System.Xml.Linq.XElement, GlobalXMLNamespace As XNamespace = "http://www.sitemaps.org/schemas/sitemap/0.9", URLSETTag As XName = GlobalXMLNamespace.GetName("urlset")
-        Dim LocalXMLNamespace As XNamespace = "", XMLTag As XName = LocalXMLNamespace.GetName("xmlns"), URLTag As XName = LocalXMLNamespace.GetName("url"), LOCTag As XName = LocalXMLNamespace.GetName("loc"), PriorityTag As XName = LocalXMLNamespace.GetName("priority"), ChangeFreqTag As XName = LocalXMLNamespace.GetName("changefreq"), LastModTag As XName = LocalXMLNamespace.GetName("lastmod")
+        Dim LocalXMLNamespace As XNamespace = "", XMLTag As XName = LocalXMLNamespace.GetName("xmlns"), URLTag As XName = GlobalXMLNamespace.GetName("url"), LOCTag As XName = GlobalXMLNamespace.GetName("loc"), PriorityTag As XName = GlobalXMLNamespace.GetName("priority"), ChangeFreqTag As XName = GlobalXMLNamespace.GetName("changefreq"), LastModTag As XName = GlobalXMLNamespace.GetName("lastmod")
         Dim xname3 As System.Xml.Linq.XElement
 
         On Error Resume Next
@@ -327,7 +330,7 @@ SavePriority:
                 For ii As Integer = 0 To CrawledFilesLV.Items.Count
                     If PriorityVar(ii, 0) = CrawledFilesLV.Items(x).SubItems(1).Text Then
                         If PriorityVar(ii, 1) = "True" And IsNothing(PriorityVar(ii, 2)) = False Then
-                            xElement2 = New XElement(PriorityTag) : xElement2.Add(PriorityVar(ii, 2)) 'Priority Object
+                            xElement2 = New XElement(PriorityTag) : xElement2.Add(CDbl(PriorityVar(ii, 2))) 'Priority Object
                             xname3 = xElement2
                             ' Each field is inserted directly after the loc node, so the last one
                             ' inserted lands first. Inserting priority, then changefreq, then
@@ -365,8 +368,10 @@ SavePriority:
         Next
 
         ' If no item qualified, an error is shown instead of saving a sitemap with an empty
-        ' urlset.
+        ' urlset. A save that fails is reported too.
+        Err.Clear()
         If CachedFiles.Root.HasElements = True Then CachedFiles.Save(SitemapPath) Else PresetMode_Text("1003", 3, "'File(s) to be Included' Cannot be Empty")
+        If Err.Number <> 0 Then PresetMode_Text("1008", 3, "Sitemap Save Failed")
     End Sub
 
     Protected Friend Sub SaveTXT(ByVal SitemapPath As String) 'Saves TXT sitemaps to users system
@@ -387,8 +392,11 @@ SavePriority:
             End If
         Next
 
-        ' Lines end in CRLF and the file is written as UTF-8, replacing any existing file.
+        ' Lines end in CRLF and the file is written as UTF-8, replacing any existing file. A write
+        ' that fails is reported.
+        Err.Clear()
         If UrlList <> Nothing Then FileIO.FileSystem.WriteAllText(SitemapPath, UrlList, False, System.Text.Encoding.UTF8) Else PresetMode_Text("1003", 3, "'File(s) to be Included' Cannot be Empty")
+        If Err.Number <> 0 Then PresetMode_Text("1008", 3, "Sitemap Save Failed")
     End Sub
 
 #End Region

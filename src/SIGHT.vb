@@ -276,7 +276,7 @@ FormatDone:
             ElseIf DomainName.StartsWith("ftp://") Then
                 DomainName = DomainName.Remove(0, 6)
             End If
-            If DomainName.Contains("www.") Then
+            If DomainName.StartsWith("www.") Then
                 DomainName = DomainName.Remove(0, 4)
             End If
             If DomainName.EndsWith("/") Then
@@ -303,8 +303,8 @@ FormatDone:
                 Else
                     main.WebsiteExists = False
                 End If
-                Exit Sub
             End If
+            Exit Sub
         ElseIf main.WebsiteLocal = False OrElse main.WebsiteURL = "Enter Website URL" Then
             Exit Sub
         End If

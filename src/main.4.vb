@@ -223,6 +223,7 @@ Partial Public Class main
             AddHandler .MouseClick, AddressOf Control_MouseClick
             SightToolTip.SetToolTip(FO_RobotHead_Opt, "Set Robot Crawl Access for Webpage")
             SightToolTip.SetToolTip(FO_RobotHead, SightToolTip.GetToolTip(FO_RobotHead_Opt))
+            FileOptionsPanel.Controls.Add(FO_RobotHead_Opt)
         End With
         ' The Yes and No buttons are each 73 px wide, at x 31 and 110, leaving a 6 px gap. Unlike
         ' the Opt labels, they get no MouseHover handler.

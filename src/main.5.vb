@@ -449,6 +449,7 @@ RobotFound:
                 ' Width and height are reduced by 1 so the right and bottom edges fall inside the
                 ' control. The rectangle is drawn outside Paint, so the next repaint erases it.
                 g.DrawRectangle(Pens.DimGray, New Rectangle(New Point(0, 0), New Size(.Width - 1, .Height - 1)))
+                g.Dispose()
             End With
         End If
     End Sub

@@ -46,16 +46,16 @@ Partial Public Class main
                 End If
                 If WebsiteSave <> Nothing Then
                     If File.Exists(WebsiteSave) = True Then
-                        If .FtpFileExists("/www/robot.txt") = True Then
+                        If .FtpFileExists("/www/robots.txt") = True Then
                             Dim Robot_Overwrite As DialogResult = PresetMode_Text("Overwrite Existing Robot File?", 0, Nothing)
                             If Robot_Overwrite = DialogResult.OK Then
-                                .FtpDelete("/www/robot.txt")
+                                .FtpDelete("/www/robots.txt")
                             Else
                                 ' Declining here also skips the submission below.
                                 Exit Sub
                             End If
                         End If
-                        If .Upload(WebsiteSave, "/www/robot.txt") = False Then
+                        If .Upload(WebsiteSave, "/www/robots.txt") = False Then
                             Call PresetMode_Text("1007", 3, "Robot File Upload Failed")
                             Exit Sub
                         Else
@@ -174,11 +174,12 @@ Partial Public Class main
         '''''''''''''''''''''''''''''''''''''''''''''''''
         On Error Resume Next    'Error Handler
         '''''''''''''''''''''''''''''''''''''''''''''''''
-        Dim Uri As String = URL.ToString.ToLower
-        If Uri.StartsWith("http://") Then : Uri = Uri.Remove(0, 7) : End If
-        If Uri.StartsWith("https://") Then : Uri = Uri.Remove(0, 8) : End If
-        If Uri.StartsWith("ftp://") Then : Uri = Uri.Remove(0, 6) : End If
-        Uri = Uri.Replace(":", "%3A")
+        Dim Uri As String = URL.ToString
+        If Uri.ToLower.StartsWith("http://") Then : Uri = Uri.Remove(0, 7) : End If
+        If Uri.ToLower.StartsWith("https://") Then : Uri = Uri.Remove(0, 8) : End If
+        If Uri.ToLower.StartsWith("ftp://") Then : Uri = Uri.Remove(0, 6) : End If
+        ' A colon is escaped only after the host, so a port stays as it is.
+        Uri = Uri.Substring(0, Uri.IndexOf("/") + 1) & Uri.Substring(Uri.IndexOf("/") + 1).Replace(":", "%3A")
         Uri = Uri.Replace(" ", "%20")
         Uri = Uri.Replace("'", "%27")
         If URL.ToLower.StartsWith("http://") Or URL.ToLower.StartsWith("ftp://") Then
@@ -322,7 +323,8 @@ Partial Public Class main
     End Sub
 
     Public Sub ScanSite_Online_Work(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScanSite_Online.DoWork
-        Call FTP_ListDir(Pelronor_FTP)
+        ' The list is filled on the UI thread, which owns the list view.
+        Call Invoke(File_List_Delegate, Pelronor_FTP)
     End Sub
 
     Public Sub UploadSitemap_Work(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UploadSitemap.DoWork
@@ -330,9 +332,9 @@ Partial Public Class main
     End Sub
 
     Public Sub SubmitSitemap_Work(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubmitSitemap.DoWork
-        ' The submitted address is WebsiteHost, a slash, and the local sitemap name with its
-        ' extension.
-        Call SubmitSite_Task(WebsiteHost & "/" & SitemapSTR & SitemapExt)
+        ' The submitted address is the uploaded /www/sitemap with its extension, on WebsiteHost
+        ' as Escape_URL gives it over http.
+        Call SubmitSite_Task(Escape_URL(WebsiteHost & "sitemap" & SitemapExt))
     End Sub
 
     Protected Friend Sub Site_Scan()

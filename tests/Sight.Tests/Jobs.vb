@@ -142,10 +142,18 @@ Public Class Jobs
                 Click(Part("FO_ChangeFreqHead_Opt"))
                 Click(Part("FO_PriorityHead_Opt"))
                 Click(Part("FO_RoboNoBTN"))
+                Assert.Same(Part("FO_RobotHead_Opt"), Form.FileOptionsPanel.GetChildAtPoint(New Point(20, 285)))
                 Assert.Equal({"/index", "True", Date.Today.ToString("yyyy-MM-dd")}, {Form.LastModVar(0, 0), Form.LastModVar(0, 1), Form.LastModVar(0, 2)})
                 Assert.Equal({"/index", "True", "Weekly"}, {Form.ChangeFreqVar(0, 0), Form.ChangeFreqVar(0, 1), Form.ChangeFreqVar(0, 2)})
                 Assert.Equal({"/index", "True", "0.5"}, {Form.PriorityVar(0, 0), Form.PriorityVar(0, 1), Form.PriorityVar(0, 2)})
                 Assert.Equal({"/index.html", "FO_RoboNoBTN"}, {Form.RobotVar(0, 0), Form.RobotVar(0, 2)})
+                ' A page's own option outlives showing another page's date.
+                Part("FO_LastModDTP").Value = Date.Today.AddDays(-1)
+                SelectRow("/About")
+                Click(Part("FO_LastModHead_Opt"))
+                SelectRow("/index")
+                SelectRow("/About")
+                Assert.Equal({"/About", "True"}, {Form.LastModVar(1, 0), Form.LastModVar(1, 1)})
                 Click(Part("FOCloseBTN"))
                 Assert.False(Form.FileOptionsPanel.Visible)
             End Sub)
@@ -177,7 +185,13 @@ Public Class Jobs
     <Fact>
     Public Sub J8_TheOnlineCrawlListsWww()
         Using Server As New FtpServer
-            CrawlOnline(Server)
+            ' Each control is used on its own thread only, as the framework checks under a debugger.
+            Control.CheckForIllegalCrossThreadCalls = True
+            Try
+                CrawlOnline(Server)
+            Finally
+                Control.CheckForIllegalCrossThreadCalls = False
+            End Try
             Run(Sub()
                     Assert.Equal(2, Form.CrawledFilesLV.Items.Count)
                     Assert.Equal({"a", ".html", "2.00 KB"}, {Row("/index").Text, Row("/index").SubItems(2).Text, Row("/index").SubItems(3).Text})
@@ -197,8 +211,14 @@ Public Class Jobs
                 Click(Part("FO_RoboNoBTN"))
                 Click(Part("F_GenerateSitemapLB"))
             End Sub)
-        Assert.Equal({"http://www.example.com/about.htm", "http://www.example.com/index.html"}, File.ReadAllLines(Path.Combine(Out, "sitemap.txt")).OrderBy(Function(Line) Line))
+        Assert.Equal({"http://www.example.com/About.htm", "http://www.example.com/index.html"}, File.ReadAllLines(Path.Combine(Out, "sitemap.txt")).OrderBy(Function(Line) Line))
         Assert.Contains("Disallow: /index.html", File.ReadAllLines(Path.Combine(Out, "robots.txt")))
+        ' A save location that can't be written is reported.
+        Dim Shown As List(Of String) = Run(Sub()
+                                               OpenFinalize("/proc")
+                                               Click(Part("F_GenerateSitemapLB"))
+                                           End Sub)
+        Assert.Equal({"Error 1008: Sitemap Save Failed"}, Shown)
     End Sub
 
     <Fact>
@@ -214,8 +234,8 @@ Public Class Jobs
                                                    Click(Part("F_GenerateSitemapLB"))
                                                End Sub, Function() Not Form.UploadSitemap.IsBusy)
             Assert.Equal({"Sitemap Upload Successful", "Robot File Upload Successful"}, Shown)
-            Assert.Equal({"http://127.0.0.1%3A" & Server.Host.Split(":"c)(1) & "/index.html"}, File.ReadAllLines(Path.Combine(Server.Www, "sitemap.txt")))
-            Assert.Contains("Disallow: /index.html", File.ReadAllLines(Path.Combine(Server.Www, "robot.txt")))
+            Assert.Equal({"http://" & Server.Host & "/index.html"}, File.ReadAllLines(Path.Combine(Server.Www, "sitemap.txt")))
+            Assert.Contains("Disallow: /index.html", File.ReadAllLines(Path.Combine(Server.Www, "robots.txt")))
             Run(Sub() Part("F_UploadCB").Checked = False)
         End Using
     End Sub
@@ -243,15 +263,18 @@ Public Class Jobs
         Try
             Using Server As New FtpServer
                 CrawlOnline(Server)
+                ' The local name is taken, so the sitemap is saved as sitemap-1.txt and uploaded as sitemap.txt.
+                Dim Out As String = Directory.CreateDirectory(Path.Combine(Temp, "out-j11")).FullName
+                File.WriteAllText(Path.Combine(Out, "sitemap.txt"), "")
                 Dim Shown As List(Of String) = Run(Sub()
                                                        Click(Form.Style_Text)
-                                                       OpenFinalize(Directory.CreateDirectory(Path.Combine(Temp, "out-j11")).FullName)
+                                                       OpenFinalize(Out)
                                                        Part("F_UploadCB").Checked = True
                                                        Part("F_SubmitCB").Checked = True
                                                        Click(Part("F_GenerateSitemapLB"))
                                                    End Sub, Function() Not Form.UploadSitemap.IsBusy AndAlso Not Form.SubmitSitemap.IsBusy)
                 Assert.Equal("Bing: Submission Successful" & vbNewLine & vbNewLine & "Google: Submission Successful", Shown.Last())
-                Dim Address As String = "sitemap=ftp://" & Server.Host & "//sitemap.txt "
+                Dim Address As String = "sitemap=http://" & Server.Host & "/sitemap.txt "
                 Assert.Equal({"GET http://www.bing.com/webmaster/ping.aspx?" & Address, "GET http://www.google.com/ping?" & Address}, Requests.Select(Function(Line) Line.Substring(0, Line.LastIndexOf(" "c) + 1)))
                 Run(Sub() Part("F_UploadCB").Checked = False)
             End Using

@@ -123,7 +123,10 @@ Public Class Rules
     Public Sub TheXMLSitemapListsTheOptionsAfterLoc()
         Dim Out As String = Directory.CreateDirectory(Path.Combine(Temp, "out-xml")).FullName
         ReadyToGenerate(Out)
+        ' Under a culture that writes a decimal comma, as the priority is set and saved.
         Run(Sub()
+                Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
                 Click(Form.Style_XML)
                 Click(Part("CS_PaneBTN"))
                 SelectRow("/index")
@@ -132,10 +135,11 @@ Public Class Rules
                 Click(Part("FO_LastModHead_Opt"))
                 OpenFinalize(Out)
                 Click(Part("F_GenerateSitemapLB"))
+                Threading.Thread.CurrentThread.CurrentCulture = Culture
             End Sub)
-        Dim Sitemap As XDocument = XDocument.Load(Path.Combine(Out, "sitemap.xml"))
-        Assert.Equal("{http://www.sitemaps.org/schemas/sitemap/0.9}urlset", Sitemap.Root.Name.ToString())
-        Dim Index As XElement = Sitemap.Root.Elements().Single(Function(Url) Url.Element("loc").Value = "http://www.example.com/index.html")
+        Dim Sitemap As XDocument = XDocument.Load(Path.Combine(Out, "sitemap.xml")), Sitemaps As XNamespace = "http://www.sitemaps.org/schemas/sitemap/0.9"
+        Assert.Equal(Sitemaps + "urlset", Sitemap.Root.Name)
+        Dim Index As XElement = Sitemap.Root.Elements(Sitemaps + "url").Single(Function(Url) Url.Element(Sitemaps + "loc").Value = "http://www.example.com/index.html")
         Assert.Equal({"loc", "lastmod", "changefreq", "priority"}, Index.Elements().Select(Function(Element) Element.Name.LocalName))
         Assert.Equal({Date.Today.ToString("yyyy-MM-dd"), "Weekly", "0.5"}, Index.Elements().Skip(1).Select(Function(Element) Element.Value))
         Assert.Equal(2, Sitemap.Root.Elements().Count())
@@ -163,7 +167,7 @@ Public Class Rules
         Dim Out As String = Directory.CreateDirectory(Path.Combine(Temp, "out-empty")).FullName
         ReadyToGenerate(Out)
         Dim Shown As List(Of String) = Run(Sub()
-                                               For Each Page As String In {"/index", "/about"}
+                                               For Each Page As String In {"/index", "/About"}
                                                    Row(Page).Focused = True
                                                    Click(Form.CrawledFilesLV)
                                                Next

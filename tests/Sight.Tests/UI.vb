@@ -108,11 +108,11 @@ Friend Module UI
         PressEnter(Form.URL_Text)
     End Sub
 
-    ''' <summary>A lowercase site folder: two webpages, a stylesheet, an image and a hidden page. Gives it as the program takes it, with backslashes.</summary>
+    ''' <summary>A lowercase site folder: two webpages (one named in mixed case), a stylesheet, an image and a hidden page. Gives it as the program takes it, with backslashes.</summary>
     Friend Function MakeSite() As String
         Dim Site As String = Directory.CreateDirectory(Path.Combine(Temp, "site-" & Guid.NewGuid().ToString("N").Substring(0, 8))).FullName
         File.WriteAllBytes(Path.Combine(Site, "index.html"), New Byte(2047) {})
-        File.WriteAllText(Path.Combine(Site, "about.htm"), "about")
+        File.WriteAllText(Path.Combine(Site, "About.htm"), "about")
         File.WriteAllText(Path.Combine(Site, "style.css"), "body {}")
         File.WriteAllBytes(Path.Combine(Site, "logo.png"), New Byte(99) {})
         File.WriteAllText(Path.Combine(Site, ".hidden.html"), "hidden")
@@ -130,10 +130,10 @@ Friend Module UI
         Return Form.CrawledFilesLV.Items.Cast(Of ListViewItem).Single(Function(Item) Item.SubItems(1).Text = Name)
     End Function
 
-    ''' <summary>Selects and focuses a row, as clicking it does.</summary>
+    ''' <summary>Focuses and selects a row, as clicking it does.</summary>
     Friend Sub SelectRow(Name As String)
-        Row(Name).Selected = True
         Row(Name).Focused = True
+        Row(Name).Selected = True
     End Sub
 
     ''' <summary>An offline site crawled, with the base address and the save location set.</summary>
