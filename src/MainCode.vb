@@ -401,9 +401,9 @@ SavePriority:
 
 #End Region
 
-#Region "Robot.txt Saving"
+#Region "Robots.txt Saving"
 
-    Protected Friend Sub SaveRB0(ByVal WebsitePath As String) 'Saves Robots.txt to users system
+    Protected Friend Sub SaveRobots(ByVal WebsitePath As String) 'Saves Robots.txt to users system
         Dim UrlList As String = "User-agent: *" & vbNewLine, ii As Integer
 
         On Error Resume Next

@@ -294,7 +294,7 @@ FormatDone:
 
     Public Sub ValidateURL()
         ' Errors end the check silently and leave WebsiteExists unchanged.
-        On Error GoTo WUNTOO
+        On Error GoTo ErrorHandler
         If main.WebsiteLocal = False Then
             If main.Evrnetwork.IsAvailable = True Then
                 ' Online existence is decided by a single ping of the formatted URL.
@@ -323,7 +323,7 @@ FormatDone:
             main.WebsiteURL = Nothing
         End If
         Exit Sub
-WUNTOO:
+ErrorHandler:
     End Sub
 
     Public Sub URL_Edit(Optional ByVal Esc As Boolean = False)
@@ -385,33 +385,33 @@ WUNTOO:
     Public Function FormatWebAddress(ByVal WebAddress As String, _
                                                  Optional ByVal Offline As Boolean = True) As Object
         On Error Resume Next
-        Dim WebForA As String = WebAddress.ToLower
+        Dim FormattedAddress As String = WebAddress.ToLower
         ' Any space makes the address invalid and returns Nothing.
-        If IsNothing(WebForA) Or WebForA.Contains(" ") Or WebForA = " " Then
+        If IsNothing(FormattedAddress) Or FormattedAddress.Contains(" ") Or FormattedAddress = " " Then
             Return Nothing
         End If
         ' A backslash means a local path, returned lowercased but otherwise unchanged.
-        If WebForA.Contains("\") Then
-            Return WebForA
+        If FormattedAddress.Contains("\") Then
+            Return FormattedAddress
         Else
-            If WebForA.StartsWith("http://") = False Then
-                WebForA = WebForA.Insert(0, "http://")
+            If FormattedAddress.StartsWith("http://") = False Then
+                FormattedAddress = FormattedAddress.Insert(0, "http://")
             End If
-            If WebForA.EndsWith("/") = False Then
-                WebForA = WebForA.Insert(WebForA.Count, "/")
+            If FormattedAddress.EndsWith("/") = False Then
+                FormattedAddress = FormattedAddress.Insert(FormattedAddress.Count, "/")
             End If
             If Offline = False Then
                 ' When the network is unavailable in online mode, no Return is reached and the
                 ' result is Nothing.
                 If main.Evrnetwork.IsAvailable = True Then
-                    If main.Evrnetwork.Ping(WebForA) = True Then
-                        Return WebForA
+                    If main.Evrnetwork.Ping(FormattedAddress) = True Then
+                        Return FormattedAddress
                     Else
                         Return Nothing
                     End If
                 End If
             Else
-                Return WebForA
+                Return FormattedAddress
             End If
         End If
     End Function
@@ -423,25 +423,25 @@ WUNTOO:
         If UnformattedURL = Nothing Or UnformattedURL = "Enter Website URL" Then
             Return "Enter Website URL"
         End If
-        Dim AbsoluteFNoI As String = UnformattedURL.ToLower
-        If AbsoluteFNoI.StartsWith("http://") Then
-            AbsoluteFNoI = AbsoluteFNoI.Remove(0, 7)
-        ElseIf AbsoluteFNoI.StartsWith("https://") Then
-            AbsoluteFNoI = AbsoluteFNoI.Remove(0, 8)
+        Dim AbsoluteURL As String = UnformattedURL.ToLower
+        If AbsoluteURL.StartsWith("http://") Then
+            AbsoluteURL = AbsoluteURL.Remove(0, 7)
+        ElseIf AbsoluteURL.StartsWith("https://") Then
+            AbsoluteURL = AbsoluteURL.Remove(0, 8)
         End If
         If FTP = True Then
-            If AbsoluteFNoI.StartsWith("ftp://") = False Then
-                AbsoluteFNoI = AbsoluteFNoI.Insert(0, "ftp://")
+            If AbsoluteURL.StartsWith("ftp://") = False Then
+                AbsoluteURL = AbsoluteURL.Insert(0, "ftp://")
             End If
         Else
-            If AbsoluteFNoI.StartsWith("http://") = False Or AbsoluteFNoI.StartsWith("https://") = False Then
-                AbsoluteFNoI = AbsoluteFNoI.Insert(0, "http://")
+            If AbsoluteURL.StartsWith("http://") = False Or AbsoluteURL.StartsWith("https://") = False Then
+                AbsoluteURL = AbsoluteURL.Insert(0, "http://")
             End If
         End If
-        If AbsoluteFNoI.EndsWith("/") = False Then
-            AbsoluteFNoI = AbsoluteFNoI.Insert(AbsoluteFNoI.Length, "/")
+        If AbsoluteURL.EndsWith("/") = False Then
+            AbsoluteURL = AbsoluteURL.Insert(AbsoluteURL.Length, "/")
         End If
-        Return AbsoluteFNoI
+        Return AbsoluteURL
     End Function
 
     Public Sub CompressFile(ByVal sourceFile As String, ByVal destinationFile As String)
@@ -495,7 +495,7 @@ WUNTOO:
     End Function
 
     Public Function Sitemap_Submission(ByVal URL As String) As Boolean
-        On Error GoTo Screw
+        On Error GoTo ErrorHandler
         Dim Success As Boolean = False
         Dim source As String = ""
 
@@ -506,13 +506,13 @@ WUNTOO:
         theStream.Close()
         Return True
 ' Any failure is shown in a message box and reported as False.
-Screw:
+ErrorHandler:
         MsgBox(ErrorToString())
         Return False
     End Function
 
     Public Function PresetMode(ByVal Mode As Integer) As System.Windows.Forms.DialogResult
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim Cypher As System.Reflection.Assembly = Nothing
         Dim CorePath As String = Nothing
 
@@ -537,12 +537,12 @@ Screw:
         ' which is None.
         Dialog = CypherType.InvokeMember("PresetMode", Reflection.BindingFlags.InvokeMethod, Type.DefaultBinder, "", New Object() {Mode})
         Return Dialog
-L0:
+ErrorHandler:
         Return Dialog
     End Function
 
     Public Function PresetMode_Text(ByVal Code As String, ByVal Mode As Integer, Optional ByVal Text As String = Nothing) As System.Windows.Forms.DialogResult
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim Cypher As System.Reflection.Assembly = Nothing
         Dim CorePath As String = Nothing
 
@@ -562,12 +562,12 @@ L0:
         CypherType = Cypher.GetType("Cypher.Cypher")
         Dialog = CypherType.InvokeMember("PresetMode_Text", Reflection.BindingFlags.InvokeMethod, Type.DefaultBinder, "", New Object() {Code, Mode, Text})
         Return Dialog
-L0:
+ErrorHandler:
         Return Dialog
     End Function
 
     Public Function ProcessRunning(ByVal Application As String) As Boolean
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim Cypher As System.Reflection.Assembly = Nothing
         Dim CorePath As String = Nothing
 
@@ -589,7 +589,7 @@ L0:
         ' not running.
         Running = CypherType.InvokeMember("ProcessesRunning", Reflection.BindingFlags.InvokeMethod, Type.DefaultBinder, "", New Object() {Application})
         Return Running
-L0:
+ErrorHandler:
         Return False
     End Function
 

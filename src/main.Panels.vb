@@ -375,15 +375,15 @@ Partial Public Class main
             .Size = New Size(15, 17)
             FinalizeMenuPanel.Controls.Add(F_SubmitCB)
         End With
-        With F_SubmitSitemapeLB
+        With F_SubmitSitemapLB
             .AutoSize = True
             .BackColor = Color.Transparent
             .ForeColor = Color.DimGray
             .Location = New Point(336, 60)
-            .Name = "F_SubmitSitemapeLB"
+            .Name = "F_SubmitSitemapLB"
             .Text = "Submit Sitemap"
-            SightToolTip.SetToolTip(F_SubmitSitemapeLB, "Ping Bing and Google with the Uploaded Sitemap")
-            FinalizeMenuPanel.Controls.Add(F_SubmitSitemapeLB)
+            SightToolTip.SetToolTip(F_SubmitSitemapLB, "Ping Bing and Google with the Uploaded Sitemap")
+            FinalizeMenuPanel.Controls.Add(F_SubmitSitemapLB)
         End With
         With F_UploadSettingsLB
             .Anchor = AnchorStyles.Top Or AnchorStyles.Right

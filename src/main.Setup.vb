@@ -22,7 +22,7 @@ Partial Public Class main
 
         ' The Engage calls build the runtime controls, so they must come after InitializeComponent
         ' and before the code below touches Style_Text, Type_Online and the other labels.
-        Enage_Main()
+        Engage_Main()
         Engage_PelronorBTN()
         Engage_CrawlSpace()
         Engage_FileOptionsPane()
@@ -81,7 +81,7 @@ Partial Public Class main
         Return If(Registry.GetValue(RegSTR, Name, Nothing), DefaultValue)
     End Function
 
-    Public Sub Enage_Main()
+    Public Sub Engage_Main()
         On Error Resume Next
         AddHandler Me.KeyUp, AddressOf Control_KeyUp
         With SmoothTimer
@@ -258,7 +258,7 @@ Partial Public Class main
     Dim F_SitemapLocation As New System.Windows.Forms.Label
     Dim F_GenerateSitemapLB As New System.Windows.Forms.Label
     Dim F_UploadSettingsLB As New System.Windows.Forms.Label
-    Dim F_SubmitSitemapeLB As New System.Windows.Forms.Label
+    Dim F_SubmitSitemapLB As New System.Windows.Forms.Label
     Dim F_SitemapLocationLB As New Web_Label
     Dim F_SitemapLocationBroLB As New Web_Label
     Dim F_SitemapSaveLocationTXT As New System.Windows.Forms.TextBox

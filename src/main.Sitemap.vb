@@ -194,25 +194,25 @@ Partial Public Class main
         '''''''''''''''''''''''''''''''''''''''''''''''''
         On Error Resume Next    'Error Handler
         '''''''''''''''''''''''''''''''''''''''''''''''''
-        Dim Wepbage_Count As Integer = 0
+        Dim File_Count As Integer = 0
         If MiscCount = False Then
-            For Wbp_Count As Integer = 0 To CrawledFilesLV.Items.Count - 1
+            For Item_Index As Integer = 0 To CrawledFilesLV.Items.Count - 1
                 ' Black rows count as webpages and dark gray ones as miscellaneous files. A row of
                 ' any other colour is in neither count.
-                If CrawledFilesLV.Items.Item(Wbp_Count).ForeColor = Color.Black Then
-                    Wepbage_Count += 1
+                If CrawledFilesLV.Items.Item(Item_Index).ForeColor = Color.Black Then
+                    File_Count += 1
                 End If
             Next
         Else
-            For OfT_Count As Integer = 0 To CrawledFilesLV.Items.Count - 1
-                If CrawledFilesLV.Items.Item(OfT_Count).ForeColor = Color.DarkGray Then
-                    Wepbage_Count += 1
+            For Item_Index As Integer = 0 To CrawledFilesLV.Items.Count - 1
+                If CrawledFilesLV.Items.Item(Item_Index).ForeColor = Color.DarkGray Then
+                    File_Count += 1
                 End If
             Next
         End If
         ' The count is returned already formatted with digit grouping, e.g. 1234 becomes "1,234"
         ' under a culture using commas.
-        Return Format((Wepbage_Count), "#,0")
+        Return Format((File_Count), "#,0")
     End Function
 
     Protected Friend Sub Sort_Count(Optional ByVal ObligatorySort As Boolean = False)
@@ -316,7 +316,7 @@ Partial Public Class main
             End If
         End If
         ' The robot file is written to the save folder on every run, compressed or not.
-        Call SaveRB0(WebsiteSav)
+        Call SaveRobots(WebsiteSav)
         If F_UploadCB.Checked Then
             UploadSitemap.RunWorkerAsync()
         End If
@@ -355,7 +355,7 @@ Partial Public Class main
             If WebsiteLocal = True Then
                 If FileIO.FileSystem.DirectoryExists(WebsiteURL) Then
                     ' Only the folder's top level is listed, and subfolders aren't scanned.
-                    For Each SiteMempF As String In FileIO.FileSystem.GetFiles(WebsiteURL)
+                    For Each SiteFile As String In FileIO.FileSystem.GetFiles(WebsiteURL)
                         Dim LV_File As New ListViewItem
                         Dim FileName_Column As New ListViewItem.ListViewSubItem
                         Dim FileType_Column As New ListViewItem.ListViewSubItem
@@ -374,14 +374,14 @@ Partial Public Class main
                             .Font = New Font("Arial", 8, FontStyle.Regular, GraphicsUnit.Point)
                             ' This keeps the last character of the folder path, so a folder ending
                             ' in a backslash gives names like "\index".
-                            .Text = SiteMempF.Remove(0, WebsiteURL.Length - 1)
-                            If FileIO.FileSystem.GetFileInfo(SiteMempF).Extension.Length > 0 Then
-                                .Text = .Text.Replace(FileIO.FileSystem.GetFileInfo(SiteMempF).Extension, "")
+                            .Text = SiteFile.Remove(0, WebsiteURL.Length - 1)
+                            If FileIO.FileSystem.GetFileInfo(SiteFile).Extension.Length > 0 Then
+                                .Text = .Text.Replace(FileIO.FileSystem.GetFileInfo(SiteFile).Extension, "")
                             End If
                         End With
 
                         With FileType_Column
-                            .Text = FileIO.FileSystem.GetFileInfo(SiteMempF).Extension
+                            .Text = FileIO.FileSystem.GetFileInfo(SiteFile).Extension
 
                             ' A type found in FT_STR marks the row black and anything else dark
                             ' gray. PageCount sorts rows into webpages and miscellaneous files by
@@ -403,12 +403,12 @@ Partial Public Class main
                             ' The size is the byte count divided by CP_Val using the built format.
                             ' With CP_Val 1024, ",", "." and DP_STR "00", 2048 bytes shows "2.00"
                             ' before CP_STR.
-                            .Text = Format(((FileIO.FileSystem.GetFileInfo(SiteMempF).Length) / CP_Val), "#" & DS_Sym & "0" & DP_Sym & DP_STR) & CP_STR
+                            .Text = Format(((FileIO.FileSystem.GetFileInfo(SiteFile).Length) / CP_Val), "#" & DS_Sym & "0" & DP_Sym & DP_STR) & CP_STR
                         End With
 
                         With FileModDate_Column
                             .ForeColor = FileName_Column.ForeColor
-                            .Text = FileIO.FileSystem.GetFileInfo(SiteMempF).LastWriteTime
+                            .Text = FileIO.FileSystem.GetFileInfo(SiteFile).LastWriteTime
                         End With
 
                         With LV_File
@@ -430,9 +430,9 @@ Partial Public Class main
 
                         ' Equality is exact: a file is left out only when its attributes are
                         ' exactly one of these five sets; Hidden alone is how Mono marks a dot file.
-                        If IO.File.GetAttributes(SiteMempF) <> (IO.FileAttributes.Hidden Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteMempF) <> _
-                            (IO.FileAttributes.ReadOnly Or IO.FileAttributes.Hidden Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteMempF) <> (IO.FileAttributes.Hidden _
-                                Or IO.FileAttributes.System Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteMempF) <> (IO.FileAttributes.Hidden Or IO.FileAttributes.System) And IO.File.GetAttributes(SiteMempF) <> IO.FileAttributes.Hidden Then
+                        If IO.File.GetAttributes(SiteFile) <> (IO.FileAttributes.Hidden Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteFile) <> _
+                            (IO.FileAttributes.ReadOnly Or IO.FileAttributes.Hidden Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteFile) <> (IO.FileAttributes.Hidden _
+                                Or IO.FileAttributes.System Or IO.FileAttributes.Archive) And IO.File.GetAttributes(SiteFile) <> (IO.FileAttributes.Hidden Or IO.FileAttributes.System) And IO.File.GetAttributes(SiteFile) <> IO.FileAttributes.Hidden Then
                             CrawledFilesLV.Items.Add(LV_File)
                         End If
                     Next
