@@ -55,18 +55,17 @@ Partial Public Class main
             If sender Is ScanBTN Then ScanBTN.BackgroundImage = My.Resources.CrawlBTN_Press
             If sender Is U_ConfirmBTN Then U_ConfirmBTN.BackgroundImage = My.Resources.SaveBTN_Press
             If sender Is URL_Label Or sender Is F_SitemapLocationLB Or sender Is Style_Text Or sender Is Style_XML Or sender Is Type_Online Or sender Is Type_Offline Or sender Is FTP_LoginLB Then
-                Dim Overlay As Brush, Grafic As Graphics, ShadowColor As Brush
+                Dim Overlay As Graphics, ShadowColor As Brush
 
                 With DirectCast(sender, System.Windows.Forms.Control)
                     ' Refresh first clears any previous overlay, so repeated presses don't stack
                     ' the translucent fill.
                     .Refresh()
                     ShadowColor = New SolidBrush(Color.FromArgb(10, Color.DimGray))
-                    Grafic = .CreateGraphics()
-                    Overlay = ShadowColor
+                    Overlay = .CreateGraphics()
                     ' An alpha of 10 gives a faint grey wash over the control's whole client area.
-                    Grafic.FillRectangle(Overlay, New RectangleF(New PointF(0, 0), .Size))
-                    Grafic.Dispose() : ShadowColor.Dispose()
+                    Overlay.FillRectangle(ShadowColor, New RectangleF(New PointF(0, 0), .Size))
+                    Overlay.Dispose() : ShadowColor.Dispose()
                 End With
 
                 With DirectCast(sender, System.Windows.Forms.Control).CreateGraphics()
@@ -144,7 +143,6 @@ Partial Public Class main
             Next
             FO_RoboYesBTN.Enabled = True
             FO_RoboNoBTN.Enabled = True
-            iFile = Nothing
         End If
     End Sub
 
@@ -232,8 +230,7 @@ SaveLastMod:
                 ' 1 is "True" or "False" from Boolean.ToString, and column 2 is the value. Readers
                 ' compare column 1 against those exact strings.
                 LastModVar(n, 1) = FO_LastModDTP.Enabled.ToString
-                LastModVar(n, 2) = FO_LastModDTP.Text.ToString
-                iFile = Nothing
+                LastModVar(n, 2) = FO_LastModDTP.Text
             ElseIf sender Is FO_ChaFreqCMB Then
                 Dim iFile As System.Windows.Forms.ListViewItem = CrawledFilesLV.FocusedItem, n As Integer = 0
                 For n = 0 To CrawledFilesLV.Items.Count
@@ -247,7 +244,6 @@ SaveChangeFreq:
                 ChangeFreqVar(n, 0) = iFile.SubItems(1).Text
                 ChangeFreqVar(n, 1) = FO_ChaFreqCMB.Enabled.ToString
                 ChangeFreqVar(n, 2) = FO_ChaFreqCMB.SelectedItem.ToString
-                iFile = Nothing
             ElseIf sender Is FO_PriorityTB Then
                 Dim iFile As System.Windows.Forms.ListViewItem = CrawledFilesLV.FocusedItem, n As Integer = 0
                 For n = 0 To CrawledFilesLV.Items.Count
@@ -263,7 +259,6 @@ SavePriority:
                 ' Priority is stored as a fraction of the track bar value, e.g. 7 becomes "0.7".
                 ' The focus handler multiplies it back by 10.
                 PriorityVar(n, 2) = (FO_PriorityTB.Value / 10).ToString
-                iFile = Nothing
             ElseIf sender Is F_UploadCB Then
             Else
                 Exit Sub
@@ -296,10 +291,9 @@ SavePriority:
     End Sub
 
     Protected Friend Sub SaveXML(ByVal SitemapPath As String) 'Saves XML sitemaps to users system
-        Dim x As Integer, y As String, z As String, UrlElement As System.Xml.Linq.XElement, CachedFiles As System.Xml.Linq.XDocument, xElement2 As System.Xml.Linq.XElement, xElement3 As System.Xml.Linq.XElement, xElement4 As System.Xml.Linq.XElement
+        Dim x As Integer, y As String, z As String, UrlElement As System.Xml.Linq.XElement, xElement2 As System.Xml.Linq.XElement
         Dim xDoc As System.Xml.Linq.XDocument, xElement1 As System.Xml.Linq.XElement, GlobalXMLNamespace As XNamespace = "http://www.sitemaps.org/schemas/sitemap/0.9", URLSETTag As XName = GlobalXMLNamespace.GetName("urlset")
         Dim LocalXMLNamespace As XNamespace = "", XMLTag As XName = LocalXMLNamespace.GetName("xmlns"), URLTag As XName = GlobalXMLNamespace.GetName("url"), LOCTag As XName = GlobalXMLNamespace.GetName("loc"), PriorityTag As XName = GlobalXMLNamespace.GetName("priority"), ChangeFreqTag As XName = GlobalXMLNamespace.GetName("changefreq"), LastModTag As XName = GlobalXMLNamespace.GetName("lastmod")
-        Dim xname3 As System.Xml.Linq.XElement
 
         On Error Resume Next
         ' An empty list or one over 50,000 items saves nothing and shows no message.
@@ -310,12 +304,10 @@ SavePriority:
             .Add(xElement1) 'End of Sitemap Top
         End With
 
-        CachedFiles = xDoc
         For x = 0 To CrawledFilesLV.Items.Count - 1 'Begining of individual URL Parent-Child
             ' Only items drawn in black are written to the sitemap. Items of any other colour are
             ' left out.
             If CrawledFilesLV.Items(x).ForeColor = Color.Black Then
-                z = Nothing
                 If WebsiteLocal = False Then
                     z = WebsiteURL
                 Else
@@ -324,19 +316,17 @@ SavePriority:
                 ' The first character of the path column is dropped before it is joined to the
                 ' base address and the file name column.
                 y = CrawledFilesLV.Items(x).SubItems(1).Text.Remove(0, 1) & CrawledFilesLV.Items(x).SubItems(2).Text
-                xElement1 = New XElement(URLTag) : xElement1.Add(New XElement(LOCTag, Escape_URL(z & y)))
-                UrlElement = xElement1
+                UrlElement = New XElement(URLTag) : UrlElement.Add(New XElement(LOCTag, Escape_URL(z & y)))
 
                 For ii As Integer = 0 To CrawledFilesLV.Items.Count
                     If PriorityVar(ii, 0) = CrawledFilesLV.Items(x).SubItems(1).Text Then
                         If PriorityVar(ii, 1) = "True" And IsNothing(PriorityVar(ii, 2)) = False Then
                             xElement2 = New XElement(PriorityTag) : xElement2.Add(CDbl(PriorityVar(ii, 2))) 'Priority Object
-                            xname3 = xElement2
                             ' Each field is inserted directly after the loc node, so the last one
                             ' inserted lands first. Inserting priority, then changefreq, then
                             ' lastmod yields loc, lastmod, changefreq, priority. Keep this
                             ' insertion order.
-                            UrlElement.Nodes(0).AddAfterSelf(xname3)
+                            UrlElement.Nodes(0).AddAfterSelf(xElement2)
                         End If
                     End If
                 Next
@@ -345,8 +335,7 @@ SavePriority:
                     If ChangeFreqVar(ii, 0) = CrawledFilesLV.Items(x).SubItems(1).Text Then
                         If ChangeFreqVar(ii, 1) = "True" And IsNothing(ChangeFreqVar(ii, 2)) = False Then
                             xElement2 = New XElement(ChangeFreqTag) : xElement2.Add(ChangeFreqVar(ii, 2)) 'Change Frquency
-                            xElement3 = xElement2 'Object
-                            UrlElement.Nodes(0).AddAfterSelf(xElement3)
+                            UrlElement.Nodes(0).AddAfterSelf(xElement2)
                         End If
                     End If
                 Next
@@ -357,20 +346,19 @@ SavePriority:
                         ' Disabling an option keeps the stored value but omits it.
                         If LastModVar(ii, 1) = "True" And IsNothing(LastModVar(ii, 2)) = False Then
                             xElement2 = New XElement(LastModTag) : xElement2.Add(LastModVar(ii, 2))
-                            xElement4 = xElement2 'LastMod Object
-                            UrlElement.Nodes(0).AddAfterSelf(xElement4)
+                            UrlElement.Nodes(0).AddAfterSelf(xElement2)
                         End If
                     End If
                 Next
 
-                CachedFiles.Root.Add(UrlElement)
+                xDoc.Root.Add(UrlElement)
             End If
         Next
 
         ' If no item qualified, an error is shown instead of saving a sitemap with an empty
         ' urlset. A save that fails is reported too.
         Err.Clear()
-        If CachedFiles.Root.HasElements = True Then CachedFiles.Save(SitemapPath) Else PresetMode_Text("1003", 3, "'File(s) to be Included' Cannot be Empty")
+        If xDoc.Root.HasElements = True Then xDoc.Save(SitemapPath) Else PresetMode_Text("1003", 3, "'File(s) to be Included' Cannot be Empty")
         If Err.Number <> 0 Then PresetMode_Text("1008", 3, "Sitemap Save Failed")
     End Sub
 

@@ -458,7 +458,7 @@ ErrorHandler:
             ' The whole source is read into one buffer; a file of 2 GB or more overflows CInt, and
             ' that OverflowException is not caught by the ApplicationException handler.
             buffer = New Byte(CInt(sourceStream.Length) - 1) {}
-            Dim checkCounter As Integer = sourceStream.Read(buffer, 0, buffer.Length)
+            sourceStream.Read(buffer, 0, buffer.Length)
             destinationStream = New FileStream(destinationFile, FileMode.Create, FileAccess.Write)
             ' leaveOpen True keeps destinationStream alive after the gzip stream closes, so the
             ' Finally block has to close both.
@@ -496,13 +496,11 @@ ErrorHandler:
 
     Public Function Sitemap_Submission(ByVal URL As String) As Boolean
         On Error GoTo ErrorHandler
-        Dim Success As Boolean = False
-        Dim source As String = ""
 
         Dim webClient As New WebClient
         ' The body is read only to prove the request succeeded; its content is discarded.
         Dim theStream As New StreamReader(webClient.OpenRead(URL))
-        source = theStream.ReadToEnd()
+        theStream.ReadToEnd()
         theStream.Close()
         Return True
 ' Any failure is shown in a message box and reported as False.
@@ -517,9 +515,6 @@ ErrorHandler:
         Dim CorePath As String = Nothing
 
         Dim CypherType As System.Type = Nothing
-        Cypher = Nothing
-        Dim c As System.Type = Nothing
-        Dim Instance As Object = Nothing
         Dim Dialog As System.Windows.Forms.DialogResult
 
         ' CoreSTR names the library folder; when it is absent the fixed install path is used. The
@@ -547,9 +542,6 @@ ErrorHandler:
         Dim CorePath As String = Nothing
 
         Dim CypherType As System.Type = Nothing
-        Cypher = Nothing
-        Dim c As System.Type = Nothing
-        Dim Instance As Object = Nothing
         Dim Dialog As System.Windows.Forms.DialogResult
 
         If Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", Nothing) = Nothing Then
@@ -572,9 +564,6 @@ ErrorHandler:
         Dim CorePath As String = Nothing
 
         Dim CypherType As System.Type = Nothing
-        Cypher = Nothing
-        Dim c As System.Type = Nothing
-        Dim Instance As Object = Nothing
         Dim Running As Boolean
 
         If Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", Nothing) = Nothing Then

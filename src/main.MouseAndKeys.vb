@@ -204,7 +204,7 @@ LastModFound:
                         ' text.
                         LastModVar(slot, 0) = .SubItems(1).Text
                         LastModVar(slot, 1) = FO_LastModDTP.Enabled.ToString
-                        LastModVar(slot, 2) = FO_LastModDTP.Text.ToString
+                        LastModVar(slot, 2) = FO_LastModDTP.Text
                     End With
                 Else
                     Exit Sub
@@ -275,7 +275,7 @@ PriorityFound:
                         PriorityVar(slot, 1) = FO_PriorityTB.Enabled.ToString
                         ' The trackbar value is divided by ten before it is stored, so a value of
                         ' 5 is saved as 0.5.
-                        PriorityVar(slot, 2) = (FO_PriorityTB.Value / 10.ToString)
+                        PriorityVar(slot, 2) = (FO_PriorityTB.Value / 10).ToString
                     End With
                 Else
                     Exit Sub

@@ -15,7 +15,6 @@ Partial Public Class main
 
 
         Dim FileO_Assembly As System.Reflection.Assembly
-        Dim FileO_Instance As Object
         Dim FileO_Type As Type
         With FileOptionsPanel
             ' Anchoring to top, bottom and right keeps the panel on the form's right edge and
@@ -255,7 +254,6 @@ Partial Public Class main
         End With
 
         With FO_AdPlaceholder
-            FileO_Type = Nothing : FileO_Assembly = Nothing : FileO_Instance = New Object
             ' The folder comes from the registry value. If the key or value is absent, GetValue
             ' returns the default folder given here, and the file name is then appended to it.
             FileO_Assembly = Reflection.Assembly.LoadFrom(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", "C:\Program Files\Pelronor\Launcher\") & "\Cypher.dll")
@@ -263,7 +261,7 @@ Partial Public Class main
             ' The value returned by this property becomes FO_AdPlaceholder. That value, not the
             ' field's earlier contents, is what gets added to the panel below.
             FO_AdPlaceholder = FileO_Type.InvokeMember("WH11_1", Reflection.BindingFlags.GetProperty, Type.DefaultBinder, "", New Object() {})
-            FileO_Instance = FileO_Type.InvokeMember("WH11_1_Settings", Reflection.BindingFlags.InvokeMethod, Type.DefaultBinder, "", New Object() {AnchorStyles.Bottom, 8, 364, 199, 29})
+            FileO_Type.InvokeMember("WH11_1_Settings", Reflection.BindingFlags.InvokeMethod, Type.DefaultBinder, "", New Object() {AnchorStyles.Bottom, 8, 364, 199, 29})
             FileOptionsPanel.Controls.Add(FO_AdPlaceholder)
         End With
     End Sub

@@ -187,7 +187,7 @@ Partial Public Class main
     '/////////////////////////////////////////////////////////
     '///////////////////////  File Types  ////////////////////
     '/////////////////////////////////////////////////////////
-    Public FT_STR() As String = {CStr(500)}
+    Public FT_STR() As String = {"500"}
 
     ''' <summary>
     ''' The VB My-style network helper, kept as a form field so every part of the form shares one

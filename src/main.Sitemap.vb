@@ -119,7 +119,7 @@ Partial Public Class main
         '''''''''''''''''''''''''''''''''''''''''''''''''
         On Error Resume Next    'Error Handler
         '''''''''''''''''''''''''''''''''''''''''''''''''
-        If URL_Label.Enabled = False = True Then
+        If URL_Label.Enabled = False Then
             Call Control_KeyUp(URL_Label, New KeyEventArgs(Keys.Enter))
         End If
         If FileOptionsPanel.Visible = True Then
@@ -174,7 +174,7 @@ Partial Public Class main
         '''''''''''''''''''''''''''''''''''''''''''''''''
         On Error Resume Next    'Error Handler
         '''''''''''''''''''''''''''''''''''''''''''''''''
-        Dim Uri As String = URL.ToString
+        Dim Uri As String = URL
         If Uri.ToLower.StartsWith("http://") Then : Uri = Uri.Remove(0, 7) : End If
         If Uri.ToLower.StartsWith("https://") Then : Uri = Uri.Remove(0, 8) : End If
         If Uri.ToLower.StartsWith("ftp://") Then : Uri = Uri.Remove(0, 6) : End If
@@ -212,7 +212,7 @@ Partial Public Class main
         End If
         ' The count is returned already formatted with digit grouping, e.g. 1234 becomes "1,234"
         ' under a culture using commas.
-        Return Format((File_Count), "#,0")
+        Return Format(File_Count, "#,0")
     End Function
 
     Protected Friend Sub Sort_Count(Optional ByVal ObligatorySort As Boolean = False)
