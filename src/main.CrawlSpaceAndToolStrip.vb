@@ -1,6 +1,4 @@
 Imports IO = System.IO
-Imports Genesis = Microsoft.VisualBasic.ApplicationServices
-Imports Destiny = Microsoft.VisualBasic.Devices
 
 Partial Public Class main
     Inherits System.Windows.Forms.Form

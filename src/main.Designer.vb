@@ -99,7 +99,6 @@ Partial Public Class main
     Friend WithEvents Label9 As System.Windows.Forms.Label
 
     Public CP_STR As String
-    ' NEW VARIABLES FOR FILE SORTING FEATRUE '
     Public LP_STR, DP_STR, DS_STR As String
     ''' <summary>
     ''' One As clause gives its type to every name before it, so both of these are Char, just as all
@@ -107,8 +106,6 @@ Partial Public Class main
     ''' </summary>
     Public DP_Sym, DS_Sym As Char
 
-    'Main Control Variable(s), so not to waste RAM space with too many variables
-    'Main Control Variable(s), so not to waste RAM space with too many variables
     'Main Control Variable(s), so not to waste RAM space with too many variables
 
     Protected Friend WebsiteUsername As String              'FTP Username

@@ -413,7 +413,7 @@ RobotFound:
                 FCloseBTN.Image = Nothing
             End If
         ElseIf e.Button = Windows.Forms.MouseButtons.Right Then  'right mouse button orders
-            If sender Is STS_PelronorBTN Then  'evernote button
+            If sender Is STS_PelronorBTN Then  'Pelronor button
                 ' A right click is rerouted through this handler with EMUMouseclick. It opens the
                 ' same menu only if those args hold the left button.
                 Control_MouseClick(sender, EMUMouseclick)
