@@ -407,7 +407,7 @@ SavePriority:
         ' length above 15 therefore means at least one Disallow line was added, and only then is
         ' the file written.
         If Len(UrlList) > 15 Then FileIO.FileSystem.WriteAllText(WebsitePath & "\robots.txt", UrlList, False)
-        WebsiteSave = WebsitePath & "\robots.txt"
+        RobotsFile = WebsitePath & "\robots.txt"
     End Sub
 #End Region
 

@@ -115,7 +115,7 @@ Partial Public Class main
     Protected Friend SitemapExt As String                   'FileExtension of High/Low-Priority File Types
     Protected Friend SitemapSTR As String                   'Final XMLSTR
     Protected Friend TrueSave As String                     'TRUE FILE, ie. txt for XML-file, XML or Compressed for Project
-    Protected Friend WebsiteSave As String                  'TRUE FILE LOCATION!
+    Protected Friend RobotsFile As String                   'Robots.txt File Location
 
     'Sorting Functions
     Private m_SortingColumn As ColumnHeader

@@ -44,8 +44,8 @@ Partial Public Class main
                 Else
                     Call PresetMode_Text("Sitemap Upload Successful", 2, Nothing)
                 End If
-                If WebsiteSave <> Nothing Then
-                    If File.Exists(WebsiteSave) = True Then
+                If RobotsFile <> Nothing Then
+                    If File.Exists(RobotsFile) = True Then
                         If .FtpFileExists("/www/robots.txt") = True Then
                             Dim Robot_Overwrite As DialogResult = PresetMode_Text("Overwrite Existing Robot File?", 0, Nothing)
                             If Robot_Overwrite = DialogResult.OK Then
@@ -55,7 +55,7 @@ Partial Public Class main
                                 Exit Sub
                             End If
                         End If
-                        If .Upload(WebsiteSave, "/www/robots.txt") = False Then
+                        If .Upload(RobotsFile, "/www/robots.txt") = False Then
                             Call PresetMode_Text("1007", 3, "Robot File Upload Failed")
                             Exit Sub
                         Else
